@@ -3,6 +3,10 @@ Public Class ToolStripEx
 
     Private m_clickThrough As Boolean = False
 
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
     Public Property ClickThrough As Boolean
         Get
             Return m_clickThrough

@@ -7,6 +7,10 @@ Imports System.Security.Cryptography
 
 Public Class Utils
 
+    Friend Const TVM_GETEXTENDEDSTYLE As Integer = &H112D
+    Friend Const TVM_SETEXTENDEDSTYLE As Integer = &H112C
+    Friend Const TVS_NOHSCROLL As Integer = &H8000
+
     <StructLayout(LayoutKind.Sequential)> _
     Private Structure BITMAPINFOHEADER
         Dim biSize As Integer
