@@ -185,7 +185,9 @@ Public Class AeroLinkLabel
             Return MyBase.Font
         End Get
         Set(ByVal value As Font)
-            MyBase.Font = value
+            ' OnPaint assigns a new Font object on every paint. Mono repaints for any new object,
+            ' so only a font that differs is handed on, as .NET itself does.
+            If Not Equals(value, MyBase.Font) Then MyBase.Font = value
             If _origfont Is Nothing Then _origfont = value
         End Set
     End Property
