@@ -4,7 +4,7 @@ Imports AeroControls.Utils
 Public Class SettingsPage
     Implements ISettingsPage
 
-    Public Sub loading() Implements ISettingsPage.loading
+    Public Sub loading()
         NormalizeFont(Me, True)
     End Sub
 
@@ -35,10 +35,10 @@ Public Class SettingsPage
         On Error Resume Next
 
         ' A missing setting defaults to "True", matching the checked state set in the designer.
-        cbWord.Checked = CBool(Main.GetSetting("CaptureWordText", "True", "OfficeExtensionPack"))
-        cbExcel.Checked = CBool(Main.GetSetting("CaptureExcelText", "True", "OfficeExtensionPack"))
-        cbOfficeText.Checked = CBool(Main.GetSetting("CaptureOfficeText", "True", "OfficeExtensionPack"))
-        cbOfficeObjects.Checked = CBool(Main.GetSetting("CaptureOfficeObjects", "True", "OfficeExtensionPack"))
+        cbWord.Checked = CBool(Settings.Main.GetSetting("CaptureWordText", "True", "OfficeExtensionPack"))
+        cbExcel.Checked = CBool(Settings.Main.GetSetting("CaptureExcelText", "True", "OfficeExtensionPack"))
+        cbOfficeText.Checked = CBool(Settings.Main.GetSetting("CaptureOfficeText", "True", "OfficeExtensionPack"))
+        cbOfficeObjects.Checked = CBool(Settings.Main.GetSetting("CaptureOfficeObjects", "True", "OfficeExtensionPack"))
     End Sub
 
     Public ReadOnly Property RequireRestart() As Boolean Implements Clipanizer.Settings.ISettingsPage.RequireRestart
