@@ -157,11 +157,11 @@ Public Class frmUpdate
             Dim dirApp As New IO.DirectoryInfo(_rollbackdir)
 
             For Each zf As IO.FileInfo In dirApp.GetFiles
-                zf.MoveTo(IO.Path.Combine(pathExeDir, zf.Name))
+                zf.CopyTo(IO.Path.Combine(pathExeDir, zf.Name), True)
             Next
 
             For Each zfolder As IO.DirectoryInfo In dirApp.GetDirectories
-                zfolder.MoveTo(IO.Path.Combine(pathExeDir, zfolder.Name))
+                My.Computer.FileSystem.CopyDirectory(zfolder.FullName, IO.Path.Combine(pathExeDir, zfolder.Name), True)
             Next
 
             lblTitle.Text = GetString("Update failed", "Update fehlgeschlagen")
