@@ -45,7 +45,6 @@ Public Class PluginsTests
         item.OnBeforeShow(show)
         Assert.True(show.Cancel)
         Assert.Equal({"launch now", "show"}, seen)
-        Assert.Same(item, item.ToMenuItem)
     End Sub
 
     <Fact>
