@@ -37,28 +37,9 @@ Public Class ExcelTextClipTypeProvider
                 End If
 
                 Dim ci = New ExcelTextClipInfo
-
-                ' Any failure while extracting the icon is swallowed, and the clip then uses
-                ' the bundled icons.
-                Try
-                    If IO.File.Exists(Params.ClipInfo.ApplicationProcessPath) Then
-                        Dim iconx As New AeroControls.IconExtractor(Params.ClipInfo.ApplicationProcessPath)
-                        Dim icon As Icon = iconx.GetIcon(0)
-                        ci.ApplicationIcon16 = AeroControls.IconExtractor.Get16pxIcon(icon).ToBitmap
-                        ci.ApplicationIcon32 = AeroControls.IconExtractor.Get32pxIcon(icon).ToBitmap
-                    End If
-                Catch ex As Exception
-
-                End Try
+                FillFromCopy(ci, Params)
 
                 ci.Title = Utils.MakeTitle(Params.Data.GetText, True)
-                ci.ApplicationProcess = Params.ClipInfo.ApplicationProcess
-                ci.ApplicationDescription = Params.ClipInfo.ApplicationDescription
-                ci.ApplicationProcessPath = Params.ClipInfo.ApplicationProcessPath
-                ci.Window = Params.ClipInfo.Window
-                ci.Formats = Params.ClipInfo.Formats
-                ci.Creator = Params.ClipInfo.Creator
-                ci.DateTime = Params.ClipInfo.DateTime
 
                 If Utils.IsLink(Params.Data.GetText.Trim) Then
                     ci.Link = Params.Data.GetText.Trim

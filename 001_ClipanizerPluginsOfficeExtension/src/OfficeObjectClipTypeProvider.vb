@@ -39,29 +39,10 @@ Public Class OfficeObjectClipTypeProvider
                 End If
 
                 Dim ci = New OfficeObjectClipInfo
-
-                ' Any failure while extracting the icon is swallowed, and the clip then uses
-                ' the bundled icons.
-                Try
-                    If IO.File.Exists(Params.ClipInfo.ApplicationProcessPath) Then
-                        Dim iconx As New AeroControls.IconExtractor(Params.ClipInfo.ApplicationProcessPath)
-                        Dim icon As Icon = iconx.GetIcon(0)
-                        ci.ApplicationIcon16 = AeroControls.IconExtractor.Get16pxIcon(icon).ToBitmap
-                        ci.ApplicationIcon32 = AeroControls.IconExtractor.Get32pxIcon(icon).ToBitmap
-                    End If
-                Catch ex As Exception
-
-                End Try
+                FillFromCopy(ci, Params)
 
                 ' An object that comes with text is titled by it; else the clip's own title is used.
                 If Params.Data.ContainsText Then ci.Title = Utils.MakeTitle(Params.Data.GetText, True)
-                ci.ApplicationProcess = Params.ClipInfo.ApplicationProcess
-                ci.ApplicationDescription = Params.ClipInfo.ApplicationDescription
-                ci.ApplicationProcessPath = Params.ClipInfo.ApplicationProcessPath
-                ci.Window = Params.ClipInfo.Window
-                ci.Formats = Params.ClipInfo.Formats
-                ci.Creator = Params.ClipInfo.Creator
-                ci.DateTime = Params.ClipInfo.DateTime
 
                 Return New ClipTypeIdentifyInfo(ci, ci.Title, Nothing, Nothing)
 
