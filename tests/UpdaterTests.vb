@@ -97,4 +97,20 @@ Public Class UpdaterTests
         Assert.False(File.Exists(Path.Combine(Path.GetDirectoryName(inner), "outside.txt")))
     End Sub
 
+    <Fact>
+    Public Sub TruncatedArchiveLeavesNoFileOpen()
+        Dim text As New StringBuilder
+        For i As Integer = 1 To 300
+            text.Append(Guid.NewGuid.ToString)
+        Next
+        Dim archive As String = MakeZip("Clipanizer.exe=" & text.ToString)
+        Dim truncated As String = Path.Combine(Path.GetDirectoryName(archive), "corrupt.zip")
+        File.WriteAllBytes(truncated, File.ReadAllBytes(archive).Take(2000).ToArray)
+
+        Dim destination As String = NewFolder()
+        Assert.ThrowsAny(Of Exception)(Sub() clsUnzip.UnpackData(destination, truncated))
+        File.WriteAllText(Path.Combine(destination, "Clipanizer.exe"), "old")
+        File.Delete(truncated)
+    End Sub
+
 End Class

@@ -11,43 +11,46 @@ Public Class clsUnzip
         Dim theBytes As Byte()
         Dim theBytesRead As Integer
         Dim inZIP As New ZipInputStream(File.OpenRead(Archive))
-        Do
-            theEntry = inZIP.GetNextEntry()
-            If theEntry Is Nothing Then
-                Exit Do
-            End If
-            ' Nothing compares as 0 for a numeric type, so zero-length entries get an empty file
-            ' instead.
-            If inZIP.Length <> Nothing Then
-                Dim fname As String = GetEntryPath(DestinationFolder, theEntry.Name)
+        Try
+            Do
+                theEntry = inZIP.GetNextEntry()
+                If theEntry Is Nothing Then
+                    Exit Do
+                End If
+                ' Nothing compares as 0 for a numeric type, so zero-length entries get an empty file
+                ' instead.
+                If inZIP.Length <> Nothing Then
+                    Dim fname As String = GetEntryPath(DestinationFolder, theEntry.Name)
 
-                ' Zip entry names separate folders with "/".
-                If fname.Contains("/") Then
-                    Dim dirName As String = fname.Substring(0, fname.LastIndexOf("/"))
+                    ' Zip entry names separate folders with "/".
+                    If fname.Contains("/") Then
+                        Dim dirName As String = fname.Substring(0, fname.LastIndexOf("/"))
 
-                    If Not Directory.Exists(dirName) Then
-                        Directory.CreateDirectory(dirName)
+                        If Not Directory.Exists(dirName) Then
+                            Directory.CreateDirectory(dirName)
+                        End If
                     End If
+
+                    theStream = File.Create(fname, CInt(inZIP.Length))
+
+                    ' ReDim takes an upper bound, so a 100-byte entry gets a 101-byte buffer.
+                    ReDim theBytes(CInt(inZIP.Length))
+
+                    theBytesRead = inZIP.Read(theBytes, 0, theBytes.Length)
+
+                    If theBytesRead > 0 Then
+                        theStream.Write(theBytes, 0, theBytesRead)
+                    End If
+
+                Else
+                    theStream = File.Create(GetEntryPath(DestinationFolder, theEntry.Name))
                 End If
-
-                theStream = File.Create(fname, CInt(inZIP.Length))
-
-                ' ReDim takes an upper bound, so a 100-byte entry gets a 101-byte buffer.
-                ReDim theBytes(CInt(inZIP.Length))
-
-                theBytesRead = inZIP.Read(theBytes, 0, theBytes.Length)
-
-                If theBytesRead > 0 Then
-                    theStream.Write(theBytes, 0, theBytesRead)
-                End If
-
-            Else
-                theStream = File.Create(GetEntryPath(DestinationFolder, theEntry.Name))
-            End If
-            theStream.Close()
-        Loop
-        theStream.Close()
-        inZIP.Close()
+                theStream.Close()
+            Loop
+        Finally
+            If theStream IsNot Nothing Then theStream.Close()
+            inZIP.Close()
+        End Try
     End Sub
 
     Private Shared Function GetEntryPath(ByVal DestinationFolder As String, ByVal EntryName As String) As String
