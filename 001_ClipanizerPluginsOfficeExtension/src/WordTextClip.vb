@@ -22,8 +22,21 @@ Public Class WordTextClip
         MyBase.New(filepath, clipinfo, extendedinfostream)
         _Info = clipinfo
     End Sub
+    ''' <summary>
+    ''' For OfficeTextClip and ExcelTextClip, which differ from this clip only in the name of their
+    ''' type, in English and German.
+    ''' </summary>
+    Protected Sub New(filepath As IO.FileInfo, clipserver As Clips.IClipServer, clipinfo As Clips.HtmlClipInfo, extendedinfostream As System.IO.Stream,
+                      english As String, german As String)
+        MyBase.New(filepath, clipserver, clipinfo, extendedinfostream)
+        _Info = clipinfo
+        _English = english
+        _German = german
+    End Sub
 
-    Private _Info As WordTextClipInfo
+    Private _Info As Clips.HtmlClipInfo
+    Private _English As String = "Word Text"
+    Private _German As String = "Word-Text"
 
     Public Overrides Function GetDescription() As String
         ' The description shown is the source window title.
@@ -62,18 +75,16 @@ Public Class WordTextClip
     End Function
 
     Public Overrides Function GetTitle() As String
-        ' A missing title falls back to the localized "Word Text".
+        ' A missing title falls back to the localized name of the type ("Word Text").
         If _Info.Title IsNot Nothing Then
             Return _Info.Title
         Else
-            Return Utils.GetLangString("Word Text",
-                                       "Word-Text")
+            Return Utils.GetLangString(_English, _German)
         End If
     End Function
 
     Public Overrides Function ToString() As String
-        Return Utils.GetLangString("Word Text",
-                                   "Word-Text")
+        Return Utils.GetLangString(_English, _German)
     End Function
 
     Public Function GetText() As String Implements Clips.ITextContainer.GetText
