@@ -31,7 +31,9 @@ Public Class UpdaterTests
     ''' Starts the updater's form as Sub Main does and waits for its last title and status.
     ''' </summary>
     Private Shared Function RunUpdate(ByVal ZipUrl As String, ByVal ProgramFolder As String) As String()
-        Using form As New frmUpdate
+        Using form As New frmUpdate, answer As New Timer With {.Interval = 100, .Enabled = True}
+            ' Message boxes are closed as a user would.
+            AddHandler answer.Tick, Sub() Application.OpenForms.OfType(Of Form).Where(Function(other) other IsNot form).ToList.ForEach(Sub(other) other.Close())
             form.ZipUrl = ZipUrl
             form.pathExeDir = ProgramFolder
             form.Show()
@@ -73,6 +75,15 @@ Public Class UpdaterTests
         Dim result As String() = RunUpdate(New Uri(MakeZip("a.txt=a")).AbsoluteUri, Path.Combine(NewFolder(), "missing"))
         Assert.Equal("Update failed", result(0))
         Assert.Contains("(c01)", result(1))
+
+        ' A file where the program has a folder fails to unpack, and the backup is copied back.
+        Dim program As String = NewFolder()
+        Directory.CreateDirectory(Path.Combine(program, "lib"))
+        File.WriteAllText(Path.Combine(program, "Clipanizer.exe"), "old")
+        result = RunUpdate(New Uri(MakeZip("Clipanizer.exe=new", "lib=file")).AbsoluteUri, program)
+        Assert.Equal("Update failed", result(0))
+        Assert.Contains("(c04)", result(1))
+        Assert.Equal("old", File.ReadAllText(Path.Combine(program, "Clipanizer.exe")))
     End Sub
 
     <Fact>
@@ -87,8 +98,10 @@ Public Class UpdaterTests
     <Fact>
     Public Sub UnzipWritesNestedAndEmptyFilesButNothingOutside()
         Dim destination As String = NewFolder()
-        clsUnzip.UnpackData(destination, MakeZip("a/b/c.txt=deep", "empty.txt=", "top.txt=top"))
+        clsUnzip.UnpackData(destination, MakeZip("d/=", "a/b/c.txt=deep", "empty.txt=", "top.txt=top", "e/empty.txt="))
         Assert.Equal("deep", File.ReadAllText(Path.Combine(destination, "a", "b", "c.txt")))
+        Assert.True(Directory.Exists(Path.Combine(destination, "d")))
+        Assert.Equal(0, New FileInfo(Path.Combine(destination, "e", "empty.txt")).Length)
         Assert.Equal(0, New FileInfo(Path.Combine(destination, "empty.txt")).Length)
         Assert.Equal("top", File.ReadAllText(Path.Combine(destination, "top.txt")))
 

@@ -38,14 +38,19 @@ Public Class clsUnzip
 
                     theBytesRead = inZIP.Read(theBytes, 0, theBytes.Length)
 
-                    If theBytesRead > 0 Then
+                    ' A read may return fewer bytes than asked for, so reading goes on until none are left.
+                    Do While theBytesRead > 0
                         theStream.Write(theBytes, 0, theBytesRead)
-                    End If
+                        theBytesRead = inZIP.Read(theBytes, 0, theBytes.Length)
+                    Loop
 
                 Else
-                    theStream = File.Create(GetEntryPath(DestinationFolder, theEntry.Name))
+                    Dim fname As String = GetEntryPath(DestinationFolder, theEntry.Name)
+                    ' A folder entry, or an empty file in a folder not made yet, needs that folder.
+                    If fname.Contains("/") Then Directory.CreateDirectory(fname.Substring(0, fname.LastIndexOf("/")))
+                    If Not theEntry.IsDirectory Then theStream = File.Create(fname)
                 End If
-                theStream.Close()
+                If theStream IsNot Nothing Then theStream.Close()
             Loop
         Finally
             If theStream IsNot Nothing Then theStream.Close()

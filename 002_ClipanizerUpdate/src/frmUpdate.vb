@@ -295,7 +295,9 @@ Public Class frmUpdate
         Dim colorBorder As Color = Nothing
         colorBorder = Color.FromArgb(223, 223, 223)
 
-        e.Graphics.DrawLine(New Pen(colorBorder), New Point(0, 0), New Point(Me.Width, 0))
+        Using borderPen As New Pen(colorBorder)
+            e.Graphics.DrawLine(borderPen, New Point(0, 0), New Point(Me.Width, 0))
+        End Using
     End Sub
 
 End Class
