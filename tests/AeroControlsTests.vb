@@ -45,6 +45,15 @@ Public Class AeroControlsTests
     End Sub
 
     <Fact>
+    Public Sub LinkWhoseCaptionNamesNothingToStartTakesTheClick()
+        Dim link As New AeroLinkLabel With {.Text = "View details"}
+        Dim clicks As Integer = 0
+        AddHandler link.MouseClick, Sub() clicks += 1
+        Click(link)
+        Assert.Equal(1, clicks)
+    End Sub
+
+    <Fact>
     Public Sub IllegalPathCharsAreFound()
         Assert.True(Utils.ContainsIllegalPathChars("a/b"))
         Assert.True(Utils.ContainsIllegalPathChars("a:b"))

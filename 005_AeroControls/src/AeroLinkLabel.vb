@@ -166,13 +166,17 @@ Public Class AeroLinkLabel
         ' every case.
         If e.Button = Windows.Forms.MouseButtons.Left AndAlso NavigateOnClick AndAlso IsLink Then
             ' A String compared with Nothing equals the empty string, so an empty Command also
-            ' falls back to Text.
-            If Command <> Nothing Then
-                ' The string goes to the shell, so it may be a URL, a file path or a program name.
-                System.Diagnostics.Process.Start(Command)
-            Else
-                System.Diagnostics.Process.Start(Text)
-            End If
+            ' falls back to Text. A string that names nothing the shell can start, such as plain
+            ' caption words, leaves the click without effect.
+            Try
+                If Command <> Nothing Then
+                    ' The string goes to the shell, so it may be a URL, a file path or a program name.
+                    System.Diagnostics.Process.Start(Command)
+                Else
+                    System.Diagnostics.Process.Start(Text)
+                End If
+            Catch ex As Win32Exception
+            End Try
         End If
     End Sub
 
@@ -185,8 +189,8 @@ Public Class AeroLinkLabel
             Return MyBase.Font
         End Get
         Set(ByVal value As Font)
-            ' OnPaint assigns a new Font object on every paint. Mono repaints for any new object,
-            ' so only a font that differs is handed on, as .NET itself does.
+            ' Mono repaints for any new Font object, so only a font that differs is handed on, as
+            ' .NET itself does.
             If Not Equals(value, MyBase.Font) Then MyBase.Font = value
             If _origfont Is Nothing Then _origfont = value
         End Set
@@ -202,14 +206,15 @@ Public Class AeroLinkLabel
             If isHovered Then
                 ' Name and size follow the current font but the style comes from _origfont, so a
                 ' style set after the first font is lost at the next paint.
-                Me.Font = New Font(Font.Name, Font.Size, If(LinkHoverUnderline, FontStyle.Underline, _origfont.Style))
+                Dim hoverStyle As FontStyle = If(LinkHoverUnderline, FontStyle.Underline, _origfont.Style)
+                If Font.Style <> hoverStyle Then Me.Font = New Font(Font.Name, Font.Size, hoverStyle)
                 Me.ForeColor = LinkHoverColor
             Else
-                Me.Font = New Font(Font.Name, Font.Size, _origfont.Style)
+                If Font.Style <> _origfont.Style Then Me.Font = New Font(Font.Name, Font.Size, _origfont.Style)
                 Me.ForeColor = LinkForeColor
             End If
         Else
-            Me.Font = New Font(Font.Name, Font.Size, _origfont.Style)
+            If Font.Style <> _origfont.Style Then Me.Font = New Font(Font.Name, Font.Size, _origfont.Style)
             Me.ForeColor = NonLinkForeColor
         End If
         MyBase.OnPaint(e)

@@ -11,6 +11,8 @@ Public Class BottomPanel
         Dim colour As New Drawing.Color()
         colour = Color.FromArgb(223, 223, 223)
         ' A one-pixel line along the top edge forms the border; the rest keeps BackColor.
-        e.Graphics.DrawLine(New System.Drawing.Pen(colour), New Drawing.Point(0, 0), New Drawing.Point(Me.Width, 0))
+        Using borderPen As New System.Drawing.Pen(colour)
+            e.Graphics.DrawLine(borderPen, New Drawing.Point(0, 0), New Drawing.Point(Me.Width, 0))
+        End Using
     End Sub
 End Class

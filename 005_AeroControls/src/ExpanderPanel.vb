@@ -42,14 +42,18 @@
 
         cTB = Color.FromArgb(223, 223, 223)
 
-        e.Graphics.DrawLine(New Pen(cTB), New Point(0, 0), New Point(Width, 0))
-        ' The separator between the toggle strip and the expanded area sits at CollapsedHeight,
-        ' with a white line one pixel below it.
-        e.Graphics.DrawLine(New Pen(cTB), New Point(0, _collapsedHeight), New Point(Width, _collapsedHeight))
+        Using borderPen As New Pen(cTB)
+            e.Graphics.DrawLine(borderPen, New Point(0, 0), New Point(Width, 0))
+            ' The separator between the toggle strip and the expanded area sits at CollapsedHeight,
+            ' with a white line one pixel below it.
+            e.Graphics.DrawLine(borderPen, New Point(0, _collapsedHeight), New Point(Width, _collapsedHeight))
+        End Using
 
         cTB = Color.FromArgb(255, 255, 255)
 
-        e.Graphics.DrawLine(New Pen(cTB), New Point(0, _collapsedHeight + 1), New Point(Width, _collapsedHeight + 1))
+        Using whitePen As New Pen(cTB)
+            e.Graphics.DrawLine(whitePen, New Point(0, _collapsedHeight + 1), New Point(Width, _collapsedHeight + 1))
+        End Using
     End Sub
 
 #End Region
@@ -107,7 +111,7 @@
         End Set
     End Property
 
-    <System.ComponentModel.Category("Expander"), System.ComponentModel.DefaultValue(120), System.ComponentModel.Description("The panel height in expanded state")> Public Property ExpandedHeight() As Integer
+    <System.ComponentModel.Category("Expander"), System.ComponentModel.DefaultValue(80), System.ComponentModel.Description("The panel height in expanded state")> Public Property ExpandedHeight() As Integer
         Get
             Return _expandedHeight
         End Get

@@ -49,21 +49,29 @@ Imports System.Drawing.Drawing2D
 
         ' Font sizes are fixed at 14 and 9; only the family follows Font. EndEllipsis cuts long
         ' text, and NoPrefix shows '&' literally.
-        TextRenderer.DrawText(e.Graphics, Caption, New Font(Font.FontFamily, 14), New Rectangle(13, 4, (Me.Width - 31), 25), Color.FromArgb(0, 110, 57), Color.Transparent, TextFormatFlags.EndEllipsis Or TextFormatFlags.NoPrefix)
+        Using captionFont As New Font(Font.FontFamily, 14)
+            TextRenderer.DrawText(e.Graphics, Caption, captionFont, New Rectangle(13, 4, (Me.Width - 31), 25), Color.FromArgb(0, 110, 57), Color.Transparent, TextFormatFlags.EndEllipsis Or TextFormatFlags.NoPrefix)
+        End Using
 
-        TextRenderer.DrawText(e.Graphics, Description, New Font(Font.FontFamily, 9), New Rectangle(15, 30, (Me.Width - 33), 18), Color.FromArgb(90, 103, 121), Color.Transparent, TextFormatFlags.EndEllipsis Or TextFormatFlags.NoPrefix)
+        Using descriptionFont As New Font(Font.FontFamily, 9)
+            TextRenderer.DrawText(e.Graphics, Description, descriptionFont, New Rectangle(15, 30, (Me.Width - 33), 18), Color.FromArgb(90, 103, 121), Color.Transparent, TextFormatFlags.EndEllipsis Or TextFormatFlags.NoPrefix)
+        End Using
 
         ' The solid line runs on the last row from x 23 to Width-23, so with Width 300 it spans 23
         ' to 277.
-        e.Graphics.DrawLine(New Pen(Color.FromArgb(214, 229, 245)), New Point(23, (Me.Height - 1)), New Point((Me.Width - 23), (Me.Height - 1)))
+        Using borderPen As New Pen(Color.FromArgb(214, 229, 245))
+            e.Graphics.DrawLine(borderPen, New Point(23, (Me.Height - 1)), New Point((Me.Width - 23), (Me.Height - 1)))
+        End Using
 
         ' The left fade covers x 6 to 25, white to border colour, overlapping the solid line by
         ' three pixels.
-        Dim LGB As New LinearGradientBrush(New Rectangle(6, Me.Height - 1, 20, 1), Color.White, Color.FromArgb(214, 229, 245), 0)
-        e.Graphics.FillRectangle(LGB, New Rectangle(6, Me.Height - 1, 20, 1))
+        Using LGB As New LinearGradientBrush(New Rectangle(6, Me.Height - 1, 20, 1), Color.White, Color.FromArgb(214, 229, 245), 0)
+            e.Graphics.FillRectangle(LGB, New Rectangle(6, Me.Height - 1, 20, 1))
+        End Using
         ' The right fade mirrors the left one; with Width 300 it covers 274 to 292.
-        Dim lgb2 As New LinearGradientBrush(New Rectangle((Me.Width - 27), Me.Height - 1, 20, 1), Color.FromArgb(214, 229, 245), Color.White, 0)
-        e.Graphics.FillRectangle(lgb2, New Rectangle((Me.Width - 26), Me.Height - 1, 19, 1))
+        Using lgb2 As New LinearGradientBrush(New Rectangle((Me.Width - 27), Me.Height - 1, 20, 1), Color.FromArgb(214, 229, 245), Color.White, 0)
+            e.Graphics.FillRectangle(lgb2, New Rectangle((Me.Width - 26), Me.Height - 1, 19, 1))
+        End Using
     End Sub
 
 #End Region

@@ -18,10 +18,13 @@ Public Class InfoPanel
     ''' </summary>
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         e.Graphics.Clear(Me.BackColor)
-        e.Graphics.DrawLine(New Pen(Color.FromArgb(204, 217, 234)), New Point(0, 0), New Point(Me.Width, 0))
-        e.Graphics.DrawLine(New Pen(Color.FromArgb(217, 227, 240)), New Point(0, 1), New Point(Me.Width, 1))
-        e.Graphics.DrawLine(New Pen(Color.FromArgb(232, 238, 247)), New Point(0, 2), New Point(Me.Width, 2))
-        e.Graphics.DrawLine(New Pen(Color.FromArgb(237, 242, 249)), New Point(0, 3), New Point(Me.Width, 3))
+        Using pen0 As New Pen(Color.FromArgb(204, 217, 234)), pen1 As New Pen(Color.FromArgb(217, 227, 240)),
+              pen2 As New Pen(Color.FromArgb(232, 238, 247)), pen3 As New Pen(Color.FromArgb(237, 242, 249))
+            e.Graphics.DrawLine(pen0, New Point(0, 0), New Point(Me.Width, 0))
+            e.Graphics.DrawLine(pen1, New Point(0, 1), New Point(Me.Width, 1))
+            e.Graphics.DrawLine(pen2, New Point(0, 2), New Point(Me.Width, 2))
+            e.Graphics.DrawLine(pen3, New Point(0, 3), New Point(Me.Width, 3))
+        End Using
     End Sub
 
 End Class

@@ -105,7 +105,7 @@ Friend NotInheritable Class LinkButton
     Protected Overrides Sub OnResize(e As EventArgs)
         MyBase.OnResize(e)
         Invalidate()
-        _link.Width = Width - 12
+        _link.Width = Width - _link.Left - 6
     End Sub
 
     Public Property Description As String
@@ -127,6 +127,8 @@ Friend NotInheritable Class LinkButton
             ' Moves the link to the right of the image, or back to the left margin when there
             ' is no image.
             _link.Location = If(_image IsNot Nothing, New Point(6 + _image.Width + 6, 6), New Point(6, 6))
+            ' The link ends 6 px before the right edge wherever it starts, so its ellipsis shows.
+            _link.Width = Width - _link.Left - 6
             Invalidate()
         End Set
     End Property

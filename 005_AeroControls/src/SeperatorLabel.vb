@@ -44,7 +44,9 @@ Public Class SeperatorLabel
         Dim textSize As SizeF = e.Graphics.MeasureString(Text, Me.Font)
         ' The line starts 5 px after the measured text at half the height. For example, Height
         ' 20 gives y = 10, and CInt rounds 10.5 to 10.
-        e.Graphics.DrawLine(New Pen(SeperatorColor), New Point(CInt(textSize.Width) + 5, CInt(Me.Height / 2)), New Point(Me.Width, CInt(Me.Height / 2)))
+        Using linePen As New Pen(SeperatorColor)
+            e.Graphics.DrawLine(linePen, New Point(CInt(textSize.Width) + 5, CInt(Me.Height / 2)), New Point(Me.Width, CInt(Me.Height / 2)))
+        End Using
     End Sub
 
 End Class

@@ -136,9 +136,13 @@ Public Class Utils
         If Bitmap1.Size = Bitmap2.Size Then
             Dim ImageConverter As New ImageConverter
             Dim Bmp1Bytes(0) As Byte
-            Bmp1Bytes = CType(ImageConverter.ConvertTo(New Bitmap(Bitmap1), Bmp1Bytes.GetType), Byte())
+            Using Copy As New Bitmap(Bitmap1)
+                Bmp1Bytes = CType(ImageConverter.ConvertTo(Copy, Bmp1Bytes.GetType), Byte())
+            End Using
             Dim Bmp2Bytes(0) As Byte
-            Bmp2Bytes = CType(ImageConverter.ConvertTo(New Bitmap(Bitmap2), Bmp2Bytes.GetType), Byte())
+            Using Copy As New Bitmap(Bitmap2)
+                Bmp2Bytes = CType(ImageConverter.ConvertTo(Copy, Bmp2Bytes.GetType), Byte())
+            End Using
 
             Dim sha As New SHA256Managed()
             Dim Hash1() As Byte = sha.ComputeHash(Bmp1Bytes)
@@ -200,12 +204,18 @@ Public Class Utils
             ' For example, 14 + 40 + biSizeImage.
             Dim FileSize As Integer = FileHeaderSize + BmpInfoHeader.biSize + BmpInfoHeader.biSizeImage
 
+            ' The pixels follow the colour table: biClrUsed entries, or 2 ^ biBitCount when that is 0
+            ' at 8 bits or less, and after a 40-byte header with BI_BITFIELDS (3) the three colour masks.
+            Dim ColorTableEntries As Integer = BmpInfoHeader.biClrUsed
+            If ColorTableEntries = 0 AndAlso BmpInfoHeader.biBitCount <= 8 Then ColorTableEntries = 1 << BmpInfoHeader.biBitCount
+            If BmpInfoHeader.biCompression = 3 AndAlso InfoHeaderSize = 40 Then ColorTableEntries += 3
+
             'FileSize  (4byte), Reserved1(2byte), Reserved2(2byte), BitmapArray(4byte): offset to start of RGBQUAD
             Dim BmpFileHeaderBytes() As Byte = BinaryStructConverter.ToByteArray(New BITMAPFILEHEADER() With {.bfType = BITMAPFILEHEADER.BM, _
                                              .bfSize = FileSize, _
                                              .bfReserved1 = 0, _
                                              .bfReserved2 = 0, _
-                                             .bfOffBits = (FileHeaderSize + InfoHeaderSize + (BmpInfoHeader.biClrUsed * 4))})
+                                             .bfOffBits = (FileHeaderSize + InfoHeaderSize + (ColorTableEntries * 4))})
 
             Dim FinalDIBStream As New MemoryStream
             ' The clipboard DIB has no file header, so one is written in front to make a complete
