@@ -12,7 +12,8 @@ Public Class PreferredFileSaver
     End Sub
 
     Private _Clip As IClip
-    Private _format As StandardOfficeFormats
+    ' No format until one is set, so a saver that was given none writes nothing.
+    Private _format As StandardOfficeFormats = CType(-1, StandardOfficeFormats)
 
     Public Property format As StandardOfficeFormats
         Get
@@ -28,38 +29,37 @@ Public Class PreferredFileSaver
             Case StandardOfficeFormats.png
                 ' The clip's data object must hold a "PNG" stream, or a "GIF" stream in the
                 ' next case.
-                Dim i As Image = Image.FromStream(_Clip.GetDataObject(False, Nothing).GetData("PNG"))
-                i.Save(strPath, Imaging.ImageFormat.Png)
+                Using s As IO.Stream = _Clip.GetDataObject(False, Nothing).GetData("PNG"), i As Image = Image.FromStream(s)
+                    i.Save(strPath, Imaging.ImageFormat.Png)
+                End Using
                 Return True
             Case StandardOfficeFormats.gif
-                Dim i As Image = Image.FromStream(_Clip.GetDataObject(False, Nothing).GetData("GIF"))
-                i.Save(strPath, Imaging.ImageFormat.Gif)
+                Using s As IO.Stream = _Clip.GetDataObject(False, Nothing).GetData("GIF"), i As Image = Image.FromStream(s)
+                    i.Save(strPath, Imaging.ImageFormat.Gif)
+                End Using
                 Return True
             Case StandardOfficeFormats.bmp
-                ' The clip must implement IImageContainer. Save gets no format argument, so
-                ' the file format is not forced to BMP here.
+                ' The clip must implement IImageContainer. Its image is written as BMP whatever
+                ' format it was read from.
                 Dim c As Clips.IImageContainer = _Clip
-                Dim i As Image = c.GetImage
-                i.Save(strPath)
+                Using i As Image = c.GetImage
+                    i.Save(strPath, Imaging.ImageFormat.Bmp)
+                End Using
                 Return True
 
             Case StandardOfficeFormats.html
                 ' FileMode.Create overwrites any existing file at this path.
-                Dim fs As New IO.FileStream(strPath, IO.FileMode.Create)
-                Dim sw As New IO.StreamWriter(fs)
-                Dim c As Clips.IHtmlContainer = _Clip
-                ' Writes the trimmed encoded HTML, so the clip must implement IHtmlContainer.
-                sw.Write(c.GetEncodedHtml(True))
-                sw.Close()
-                fs.Close()
+                Using fs As New IO.FileStream(strPath, IO.FileMode.Create), sw As New IO.StreamWriter(fs)
+                    Dim c As Clips.IHtmlContainer = _Clip
+                    ' Writes the trimmed encoded HTML, so the clip must implement IHtmlContainer.
+                    sw.Write(c.GetEncodedHtml(True))
+                End Using
                 Return True
 
             Case StandardOfficeFormats.text
-                Dim fs As New IO.FileStream(strPath, IO.FileMode.Create)
-                Dim sw As New IO.StreamWriter(fs)
-                sw.Write(_Clip.GetDataObject(False, Nothing).GetText)
-                sw.Close()
-                fs.Close()
+                Using fs As New IO.FileStream(strPath, IO.FileMode.Create), sw As New IO.StreamWriter(fs)
+                    sw.Write(_Clip.GetDataObject(False, Nothing).GetText)
+                End Using
                 Return True
         End Select
         Return False
