@@ -5,7 +5,7 @@ Imports System.ComponentModel
 Public Class AeroLinkLabel
     Inherits Label
 
-#Region "Im"
+#Region "DLL imports"
     Private Declare Function LoadCursor Lib "user32.dll" (ByVal hInstance As Integer, ByVal lpCursorName As Integer) As Integer
     Private Declare Function SetCursor Lib "user32.dll" (ByVal hCursor As Integer) As Integer
 

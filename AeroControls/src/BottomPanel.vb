@@ -7,7 +7,7 @@ Public Class BottomPanel
         Me.Dock = DockStyle.Bottom
     End Sub
 
-    Private Sub Panel1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+    Private Sub BottomPanel_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Dim colour As New Drawing.Color()
         colour = Color.FromArgb(223, 223, 223)
         ' A one-pixel line along the top edge forms the border; the rest keeps BackColor.

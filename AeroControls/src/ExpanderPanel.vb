@@ -37,7 +37,7 @@
     End Sub
 
     'design border top, down
-    Private Sub Panel1_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles MyBase.Paint
+    Private Sub ExpanderPanel_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles MyBase.Paint
         Dim cTB As New Color()
 
         cTB = Color.FromArgb(223, 223, 223)

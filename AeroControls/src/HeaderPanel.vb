@@ -36,7 +36,7 @@ Imports System.Drawing.Drawing2D
 #Region "Methods"
 
     ' Whenever the header panel resizes
-    Private Sub resize_changd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub resize_changed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Text rectangles and the border are computed from Width and Height, so any resize needs a
         ' full repaint.
         Me.Invalidate()

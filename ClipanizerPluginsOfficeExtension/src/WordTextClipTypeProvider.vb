@@ -33,10 +33,10 @@ Public Class WordTextClipTypeProvider
 
                 'Check for duplicate for Copy-Paste-Copy
                 If Params.PreviousClip IsNot Nothing AndAlso TypeOf Params.PreviousClip.ClipInfo Is WordTextClipInfo AndAlso TypeOf Params.PreviousClip Is WordTextClip Then
-                    Dim us As WordTextClip = Params.PreviousClip
+                    Dim wt As WordTextClip = Params.PreviousClip
                     ' Both sides are trimmed before comparing, so a copy of just-pasted text
                     ' counts as a duplicate.
-                    If Utils.TrimHtml(s) = us.GetHtml(True) Then
+                    If Utils.TrimHtml(s) = wt.GetHtml(True) Then
                         Return New ClipTypeIdentifyInfo(False, True)
                     End If
                 End If

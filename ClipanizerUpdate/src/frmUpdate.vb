@@ -27,7 +27,7 @@ Public Class frmUpdate
         Try
             If IO.Directory.Exists(strTempdir) = False Then IO.Directory.CreateDirectory(strTempdir)
             WebClient.DownloadFileAsync(New Uri(ZipUrl), strZipPath)
-        Catch websex As WebException
+        Catch webEx As WebException
             lblTitle.Text = GetString("Update failed", "Update fehlgeschlagen")
             lblStatus.Text = GetString("An error occured. Please try again later.", "Ein Fehler ist aufgetreten. Bitte versuchen Sie es später erneut.")
             Return False
@@ -287,7 +287,7 @@ Public Class frmUpdate
         If e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
     End Sub
 
-    Private Sub btnCancel_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Application.Exit()
     End Sub
 
