@@ -39,7 +39,7 @@ Public Class AeroTreeView
         ' A major version above 5 means Windows Vista and later; the extended style messages need
         ' a created handle, so this runs after the base call.
         If Environment.OSVersion.Version.Major > 5 Then
-            Dim style As System.IntPtr = DirectCast(NativeMethods.SendMessage(Me.Handle, Utils.TVM_GETEXTENDEDSTYLE, IntPtr.Zero, IntPtr.Zero), System.IntPtr)
+            Dim style As System.IntPtr = NativeMethods.SendMessage(Me.Handle, Utils.TVM_GETEXTENDEDSTYLE, IntPtr.Zero, IntPtr.Zero)
             'TVS_EX_AUTOHSCROLL Or TVS_EX_FADEINOUTEXPANDOS
             style = style.ToInt32() Or &H60
             NativeMethods.SendMessage(Me.Handle, Utils.TVM_SETEXTENDEDSTYLE, IntPtr.Zero, style)

@@ -17,16 +17,13 @@ Public NotInheritable Class BinaryStructConverter
     Public Shared Function FromByteArray(Of T As Structure)(ByVal bytes() As Byte) As T
         Dim ptr As IntPtr = IntPtr.Zero
         Try
-            Dim Obj As Object = Nothing
-
             Dim size As Integer = Marshal.SizeOf(GetType(T))
             ptr = Marshal.AllocHGlobal(size)
             ' bytes must hold at least SizeOf(T) bytes or Copy throws; extra trailing bytes are
             ' ignored, and a Nothing array throws too.
             Marshal.Copy(bytes, 0, ptr, size)
-            Obj = Marshal.PtrToStructure(ptr, GetType(T))
 
-            Return CType(Obj, T)
+            Return CType(Marshal.PtrToStructure(ptr, GetType(T)), T)
         Finally
             ' ptr stays Zero if allocation throws, so only memory actually allocated is freed.
             If ptr <> IntPtr.Zero Then Marshal.FreeHGlobal(ptr)

@@ -38,20 +38,14 @@
 
     'design border top, down
     Private Sub ExpanderPanel_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles MyBase.Paint
-        Dim cTB As New Color()
-
-        cTB = Color.FromArgb(223, 223, 223)
-
-        Using borderPen As New Pen(cTB)
+        Using borderPen As New Pen(Color.FromArgb(223, 223, 223))
             e.Graphics.DrawLine(borderPen, New Point(0, 0), New Point(Width, 0))
             ' The separator between the toggle strip and the expanded area sits at CollapsedHeight,
             ' with a white line one pixel below it.
             e.Graphics.DrawLine(borderPen, New Point(0, _collapsedHeight), New Point(Width, _collapsedHeight))
         End Using
 
-        cTB = Color.FromArgb(255, 255, 255)
-
-        Using whitePen As New Pen(cTB)
+        Using whitePen As New Pen(Color.FromArgb(255, 255, 255))
             e.Graphics.DrawLine(whitePen, New Point(0, _collapsedHeight + 1), New Point(Width, _collapsedHeight + 1))
         End Using
     End Sub

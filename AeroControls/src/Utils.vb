@@ -83,14 +83,14 @@ Public Class Utils
         Next
 
         'Add other unsafe chars such as /,\,:,?,",>,<,*,| etc..
-        lstIllegalChar.Add(CChar("/"))
-        lstIllegalChar.Add(CChar("\"))
-        lstIllegalChar.Add(CChar(":"))
-        lstIllegalChar.Add(CChar("*"))
-        lstIllegalChar.Add(CChar("?"))
-        lstIllegalChar.Add(CChar("<"))
-        lstIllegalChar.Add(CChar(">"))
-        lstIllegalChar.Add(CChar("|"))
+        lstIllegalChar.Add("/"c)
+        lstIllegalChar.Add("\"c)
+        lstIllegalChar.Add(":"c)
+        lstIllegalChar.Add("*"c)
+        lstIllegalChar.Add("?"c)
+        lstIllegalChar.Add("<"c)
+        lstIllegalChar.Add(">"c)
+        lstIllegalChar.Add("|"c)
 
         ' Returns at the first match. str must not be Nothing.
         For Each CH In lstIllegalChar
@@ -157,7 +157,6 @@ Public Class Utils
                     End If
                 Next
             End If
-            ImageConverter = Nothing
         End If
 
         Return Results

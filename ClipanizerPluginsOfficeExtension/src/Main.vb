@@ -109,12 +109,11 @@ Public Class Main
             ' The Office text and Word text providers both accept HTML copied from WINWORD.
             ' Adding, removing or reordering entries here can change which clip type such a
             ' copy becomes.
-            Dim p = New Clips.IClipTypeProvider() _
+            Return New Clips.IClipTypeProvider() _
             {New OfficeObjectClipTypeProvider,
              New OfficeTextClipTypeProvider,
              New WordTextClipTypeProvider,
              New ExcelTextClipTypeProvider}
-            Return p
         End Get
     End Property
 
@@ -127,18 +126,16 @@ Public Class Main
     Public ReadOnly Property PasteFormatProviders As IPasteFormatProvider() Implements IPlugin.PasteFormatProviders
         Get
             ' A single paste provider serves every clip type this plug-in creates.
-            Dim pf = New IPasteFormatProvider() _
+            Return New IPasteFormatProvider() _
                 {New Clipanizer.Plugins.OfficeExtensionPack.PasteFormatProvider}
-            Return pf
         End Get
     End Property
 
     Public ReadOnly Property SaveFormatProviders As ISaveFormatProvider() Implements IPlugin.SaveFormatProviders
         Get
             ' A single save provider serves every clip type this plug-in creates.
-            Dim pf = New ISaveFormatProvider() _
+            Return New ISaveFormatProvider() _
                 {New Clipanizer.Plugins.OfficeExtensionPack.SaveFormatProvider}
-            Return pf
         End Get
     End Property
 

@@ -103,8 +103,7 @@ Public Class OfficeTextClipTypeProvider
                 Dim extendedinfo As New Dictionary(Of String, Object)
                 extendedinfo.Add("EncodedHtml", Params.EncodedHtml)
 
-                Dim cii As New ClipTypeIdentifyInfo(ci, ci.Title, extendedinfo, Nothing)
-                Return cii
+                Return New ClipTypeIdentifyInfo(ci, ci.Title, extendedinfo, Nothing)
 
             End If
 

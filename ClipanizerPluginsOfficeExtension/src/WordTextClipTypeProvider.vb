@@ -83,8 +83,7 @@ Public Class WordTextClipTypeProvider
                 ' Read back by GetEncodedHtml through the clip file's "EncodedHtml" field.
                 extendedinfo.Add("EncodedHtml", Params.EncodedHtml)
 
-                Dim cii As New ClipTypeIdentifyInfo(ci, ci.Title, extendedinfo, Nothing)
-                Return cii
+                Return New ClipTypeIdentifyInfo(ci, ci.Title, extendedinfo, Nothing)
 
             End If
 

@@ -292,10 +292,7 @@ Public Class frmUpdate
     End Sub
 
     Private Sub Panel1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
-        Dim colorBorder As Color = Nothing
-        colorBorder = Color.FromArgb(223, 223, 223)
-
-        Using borderPen As New Pen(colorBorder)
+        Using borderPen As New Pen(Color.FromArgb(223, 223, 223))
             e.Graphics.DrawLine(borderPen, New Point(0, 0), New Point(Me.Width, 0))
         End Using
     End Sub
